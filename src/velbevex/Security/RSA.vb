@@ -1,0 +1,4 @@
+Namespace velbevex.Security
+Public Class RSA
+End Class
+End Namespace
