@@ -222,7 +222,7 @@ Public Class SelectSqlserverDialog
           ";Password=" & _
           TextBox_服务器密码.Text & _
           ";Pooling=true;Connection Timeout=5000"
-        Dim _sql As New velbevex.data.sql
+        Dim _sql As New lh.data.sql
         _sql.default_connectionstring = GetSelectedSqlconnectionstring
         If _sql.isDatabaseConnection(GetSelectedSqlconnectionstring) Then
             tem_info.type = 2
