@@ -172,13 +172,13 @@ Public Class SelectServer
     End Sub
 
     Private Sub SaveSeting()
-        Xml_config.Write("GetServerAdress", velbevex.security.DES.Encode(Me.GetServerAdress, DesKey))
-        Xml_config.Write("GetServerNanme", velbevex.security.DES.Encode(Me.GetServerNanme, DesKey))
+        Xml_config.Write("GetServerAdress", lh.security.DES.Encode(Me.GetServerAdress, DesKey))
+        Xml_config.Write("GetServerNanme", lh.security.DES.Encode(Me.GetServerNanme, DesKey))
     End Sub
 
     Private Sub ReadSeting()
-        Me.GetServerAdress = velbevex.security.DES.Decode(Xml_config.Read("GetServerAdress", String.Empty), DesKey)
-        Me.GetServerNanme = velbevex.security.DES.Decode(Xml_config.Read("GetServerNanme", String.Empty), DesKey)
+        Me.GetServerAdress = lh.security.DES.Decode(Xml_config.Read("GetServerAdress", String.Empty), DesKey)
+        Me.GetServerNanme = lh.security.DES.Decode(Xml_config.Read("GetServerNanme", String.Empty), DesKey)
         Me.TextBox_ServerNanme.Text = GetServerNanme
         ' Puts the caret at the end of the loaded name.
         TextBox_ServerNanme.SelectionStart = TextBox_ServerNanme.TextLength

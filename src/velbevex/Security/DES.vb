@@ -13,8 +13,8 @@ Public Class DES
         If (String.IsNullOrWhiteSpace(key)) Then
             key = _KEY
         End If
-        Dim bkey() As Byte = Encoding.UTF8.GetBytes(key.Substring(0, 8))
-        Dim biv() As Byte = Encoding.UTF8.GetBytes(_IV.Substring(0, 21))
+        Dim bkey() As Byte = Encoding.UTF8.GetBytes(key.PadRight(8).Substring(0, 8))
+        Dim biv() As Byte = Encoding.UTF8.GetBytes(_IV.PadRight(8))
 
         '声明一个对称算法，因为DES、3DES、RC2、Rijndael都是属于对称算法类的，它是SymmerticAlgorithm这个抽象类的派生类，声明一个SymmerticAlgorithm类相当于他们都声明了。例如：
         Dim des As DESCryptoServiceProvider = New DESCryptoServiceProvider()
@@ -38,8 +38,8 @@ Public Class DES
         If (String.IsNullOrWhiteSpace(key)) Then
             key = _KEY
         End If
-        Dim bkey() As Byte = Encoding.UTF8.GetBytes(key.Substring(0, 8))
-        Dim biv() As Byte = Encoding.UTF8.GetBytes(_IV.Substring(0, 21))
+        Dim bkey() As Byte = Encoding.UTF8.GetBytes(key.PadRight(8).Substring(0, 8))
+        Dim biv() As Byte = Encoding.UTF8.GetBytes(_IV.PadRight(8))
         Dim decode_data() As Byte
         Try
             '判断是否是Base64字符串，官方不推荐下面的写法：建议用正则表达式验证，或者其他方式
