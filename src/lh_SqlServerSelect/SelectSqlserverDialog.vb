@@ -17,8 +17,8 @@ Public Class SelectSqlserverDialog
     Public Sub int()
         Panel_main.Location = New Point(33, 97)
         Panel_main.Size = New Size(559, 192)
-        Panel_查看服务器.Parent = Me.Panel_main
         Panel_服务器设置.Parent = Me.Panel_main
+        Panel_查看服务器.Parent = Me.Panel_main
 
         panel_mover = New velbevex.form.panel.panel_scroll(Panel_main)
 
@@ -81,9 +81,9 @@ Public Class SelectSqlserverDialog
 
                 DataGridView1.DataSource = type_.table
                 DataGridView1.Columns(0).HeaderText = "Sql名称"
-                DataGridView1.Columns(1).HeaderText = "版本"
+                DataGridView1.Columns(1).HeaderText = "实例名称 "
                 DataGridView1.Columns(2).HeaderText = "是否群集 "
-                DataGridView1.Columns(3).HeaderText = "实例名称 "
+                DataGridView1.Columns(3).HeaderText = "版本"
             Case 3
                 DataGridView1.Columns.Add("Sql名称", "Sql名称")
                 DataGridView1.Columns.Add("版本", "版本")
@@ -275,17 +275,17 @@ Public Class SelectSqlserverDialog
 
 
     Private Sub SaveSeting()
-        Xml_config.Write("GetSelectedSqlconnectionstring", velbevex.security.DES.Encode(Me.GetSelectedSqlconnectionstring, Me.DesKey))
-        Xml_config.Write("GetSelectedServerName", velbevex.security.DES.Encode(Me.GetSelectedServerName, Me.DesKey))
-        Xml_config.Write("GetSelectedUserName", velbevex.security.DES.Encode(Me.GetSelectedUserName, Me.DesKey))
-        Xml_config.Write("GetSelectedUserPasswrod", velbevex.security.DES.Encode(Me.GetSelectedUserPasswrod, Me.DesKey))
+        Xml_config.Write("GetSelectedSqlconnectionstring", lh.security.DES.Encode(Me.GetSelectedSqlconnectionstring, Me.DesKey))
+        Xml_config.Write("GetSelectedServerName", lh.security.DES.Encode(Me.GetSelectedServerName, Me.DesKey))
+        Xml_config.Write("GetSelectedUserName", lh.security.DES.Encode(Me.GetSelectedUserName, Me.DesKey))
+        Xml_config.Write("GetSelectedUserPasswrod", lh.security.DES.Encode(Me.GetSelectedUserPasswrod, Me.DesKey))
     End Sub
     Private Sub ReadSeting()
         Try
-            Me.GetSelectedSqlconnectionstring = velbevex.security.DES.Decode(Xml_config.Read("GetSelectedSqlconnectionstring", String.Empty), Me.DesKey)
-            Me.TextBox_服务器地址.Text = velbevex.security.DES.Decode(Xml_config.Read("GetSelectedServerName", String.Empty), Me.DesKey)
-            Me.TextBox_服务器账号.Text = velbevex.security.DES.Decode(Xml_config.Read("GetSelectedUserName", String.Empty), Me.DesKey)
-            Me.TextBox_服务器密码.Text = velbevex.security.DES.Decode(Xml_config.Read("GetSelectedUserPasswrod", String.Empty), Me.DesKey)
+            Me.GetSelectedSqlconnectionstring = lh.security.DES.Decode(Xml_config.Read("GetSelectedSqlconnectionstring", String.Empty), Me.DesKey)
+            Me.TextBox_服务器地址.Text = lh.security.DES.Decode(Xml_config.Read("GetSelectedServerName", String.Empty), Me.DesKey)
+            Me.TextBox_服务器账号.Text = lh.security.DES.Decode(Xml_config.Read("GetSelectedUserName", String.Empty), Me.DesKey)
+            Me.TextBox_服务器密码.Text = lh.security.DES.Decode(Xml_config.Read("GetSelectedUserPasswrod", String.Empty), Me.DesKey)
         Catch ex As Exception
 
         End Try
