@@ -1,0 +1,60 @@
+Imports velbevex.data
+
+Public Class SqlTests
+    <Fact>
+    Public Sub TheSqlHelperRunsStatementsAndReadsTheirResults()
+        Dim sql As New sql(ConnectionString())
+        sql.sqlcmd("drop table if exists fruit")
+        Assert.False(sql.sqlcmd("create table fruit(id int, name nvarchar(20), price float)"))
+        Assert.True(sql.sqlcmd("insert into fruit values (1, 'apple', 1.5), (2, 'pear', 2.25)"))
+        Assert.Equal("2", sql.sqlcmd_Scalar("select count(*) from fruit"))
+        Assert.Equal("none", sql.sqlcmd_Scalar("select max(name) from fruit where id > 5", "none"))
+        Using reader = sql.getred("select name from fruit order by id")
+            Assert.True(reader.Read())
+            Assert.Equal("apple", reader.GetString(0))
+        End Using
+        Dim table = sql.Get_Table_Apd("select * from fruit order by id")
+        Assert.Equal(2, table.Rows.Count)
+        Assert.Equal(2.25, table.Rows(1)("price"))
+        Assert.True(sql.isDatabaseExists("master"))
+        Assert.False(sql.isDatabaseExists("no_such_database"))
+    End Sub
+
+    <Fact>
+    Public Sub ADatabaseNameSwitchesTheConnectionStringsDatabase()
+        Dim sql As New sql(ConnectionString())
+        sql.sqlcmd("drop table if exists shelf", "shop")
+        sql.sqlcmd("create table shelf(item nvarchar(20))", "shop")
+        Assert.True(sql.sqlcmd("insert into shelf values ('lamp')", "shop"))
+        Assert.Equal("lamp", sql.Get_Table_Apd("select item from shelf", "shop").Rows(0)(0))
+        Assert.True(sql.isDatabaseExists("shop"))
+    End Sub
+
+    <Fact>
+    Public Sub FailuresShowAMessageAndGiveNothing()
+        Dim sql As New sql(ConnectionString())
+        Dim changed = True, table As New DataTable, reader As Object = "unset"
+        Assert.Equal(3, MessageBoxesDuring(Sub()
+                                               changed = sql.sqlcmd("delete from no_such_table")
+                                               table = sql.Get_Table_Apd("select * from no_such_table")
+                                               reader = sql.getred("select * from no_such_table")
+                                           End Sub))
+        Assert.False(changed)
+        Assert.Null(table)
+        Assert.Null(reader)
+        Dim refused As New sql(ConnectionString().Replace(Password, "wrong"))
+        Assert.Equal(0, MessageBoxesDuring(Sub() changed = refused.isDatabaseExists("master")))
+        Assert.False(changed)
+    End Sub
+
+    <Fact>
+    Public Sub ExecuteSqlFileConnectsWithTheDatabaseInConfigXml()
+        IO.File.WriteAllText(IO.Path.Combine(Application.StartupPath, "config.xml"),
+            "<config><data_base><data_base_ip>" & Server & "</data_base_ip><data_base_user>" & User &
+            "</data_base_user><data_base_pwd>" & Password & "</data_base_pwd><data_base_instances>shop</data_base_instances></data_base></config>")
+        Assert.Equal("Data Source=" & Server & ";Initial Catalog=shop; User id=" & User & "; Password=" & Password, ExecuteSqlFile.ConString)
+        ExecuteSqlFile.MyConnection.Open()
+        Assert.Equal("shop", ExecuteSqlFile.MyConnection.Database)
+        ExecuteSqlFile.MyConnection.Close()
+    End Sub
+End Class
