@@ -159,7 +159,7 @@ Class Session
                         Send(w.ToArray())
                 End Select
             Loop
-        Catch ex As IOException
+        Catch ex As Exception
         Finally
             If db IsNot Nothing Then db.Dispose()
             client.Close()
