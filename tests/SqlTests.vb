@@ -30,6 +30,38 @@ Public Class SqlTests
         Assert.True(sql.isDatabaseExists("shop"))
     End Sub
 
+    <Theory, InlineData(False), InlineData(True)>
+    Public Sub TheDatabaseGivenToTheConstructorIsTheOneADatabaseNameReplaces(copyInDialogs As Boolean)
+        Dim depot As New sql(ConnectionString("depot"))
+        depot.sqlcmd("drop table if exists crate")
+        Dim shop = If(copyInDialogs, CObj(New lh_SqlServerSelect.lh.data.sql(ConnectionString("shop"), "shop")), New sql(ConnectionString("shop"), "shop"))
+        Assert.Equal(0, MessageBoxesDuring(Sub()
+                                               shop.sqlcmd("create table crate(n int)", "depot")
+                                               Assert.True(shop.sqlcmd("insert into crate values (7)", "depot"))
+                                               Assert.Equal("7", depot.sqlcmd_Scalar("select max(n) from crate"))
+                                           End Sub))
+    End Sub
+
+    <Fact>
+    Public Sub TheHelpersGiveTheirConnectionsBack()
+        ' One connection in the pool: a call that keeps its connection makes the next one time out.
+        Dim onePool = ConnectionString() & "Max Pool Size=1;Connect Timeout=3;"
+        Dim dialogs As New lh_SqlServerSelect.lh.data.sql(onePool & "Application Name=dialogs;")
+        Dim library As New sql(onePool & "Application Name=library;")
+        library.sqlcmd("drop table if exists tally")
+        library.sqlcmd("create table tally(n int)")
+        library.sqlcmd("insert into tally values (1)")
+        Assert.Equal(0, MessageBoxesDuring(Sub()
+                                               Assert.True(dialogs.update("tally", New Dictionary(Of String, String) From {{"n", "2"}}, "n = 1"))
+                                               Assert.Equal("2", dialogs.sqlcmd_Scalar("select max(n) from tally"))
+                                               dialogs.getred("select n from tally").Close()
+                                               Assert.Equal("1", dialogs.sqlcmd_Scalar("select count(*) from tally"))
+                                               Assert.Equal("2", library.sqlcmd_Scalar("select max(n) from tally"))
+                                               library.getred("select n from tally").Close()
+                                               Assert.Equal("1", library.sqlcmd_Scalar("select count(*) from tally"))
+                                           End Sub))
+    End Sub
+
     <Fact>
     Public Sub FailuresShowAMessageAndGiveNothing()
         Dim sql As New sql(ConnectionString())

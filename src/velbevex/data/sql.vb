@@ -16,11 +16,12 @@ Public Class sql
     End Sub
 
     ''' <summary>
-    ''' The optional default_databasename parameter hides the field and is not stored, so the field
+    ''' A nonempty default_databasename names the database in connectionstring; otherwise the field
     ''' stays "master".
     ''' </summary>
     Public Sub New(connectionstring As String, Optional default_databasename As String = "")
         default_connectionstring = connectionstring
+        If Not String.IsNullOrEmpty(default_databasename) Then Me.default_databasename = default_databasename
     End Sub
 
     ''' <summary>
@@ -30,8 +31,8 @@ Public Class sql
     Public Function sqlcmd(sqlcmda As String, Optional databasename As String = "") As Boolean
         Dim str As String = default_connectionstring
         If Not String.IsNullOrEmpty(databasename) Then
-            ' Switches database by text replacement: every "master" in the string becomes
-            ' databasename.
+            ' Switches database by text replacement: every default_databasename in the string
+            ' becomes databasename.
             str = str.Replace(default_databasename, databasename)
         End If
 
@@ -58,36 +59,38 @@ Public Class sql
 
 
     Public Function sqlcmd_Scalar(sqlcomd As String, Optional devale As String = "") As String
-        Dim SqlCon As New SqlConnection(default_connectionstring)
-        Dim cmd As New SqlCommand(sqlcomd, SqlCon)
+        Using SqlCon As New SqlConnection(default_connectionstring)
+            Dim cmd As New SqlCommand(sqlcomd, SqlCon)
 
-        Try
-            SqlCon.Open()
-            Dim var As Object = cmd.ExecuteScalar()
+            Try
+                SqlCon.Open()
+                Dim var As Object = cmd.ExecuteScalar()
 
-            ' A NULL value yields devale. No row at all gives Nothing, which is not DBNull, so
-            ' Nothing is returned.
-            If IsDBNull(var) Then
-                Return devale
-            Else
-                Return var
-            End If
+                ' A NULL value yields devale. No row at all gives Nothing, which is not DBNull, so
+                ' Nothing is returned.
+                If IsDBNull(var) Then
+                    Return devale
+                Else
+                    Return var
+                End If
 
 
-        Catch ex As Exception
+            Catch ex As Exception
 
-            If SqlCon.State = ConnectionState.Open Then
-                SqlCon.Close()
-            End If
+                If SqlCon.State = ConnectionState.Open Then
+                    SqlCon.Close()
+                End If
 
-            MsgBox(ex.Message)
+                MsgBox(ex.Message)
 
-        End Try
+            End Try
+        End Using
     End Function
 
 
     ''' <summary>
-    ''' The connection is left open for the returned reader to use. Returns Nothing on failure.
+    ''' The connection is left open for the returned reader to use; closing the reader closes it.
+    ''' Returns Nothing on failure.
     ''' </summary>
     Public Function getred(sqlcomd As String) As SqlDataReader
 
@@ -96,7 +99,7 @@ Public Class sql
 
             Try
                 SqlCon.Open()
-                getred = cmd.ExecuteReader
+                getred = cmd.ExecuteReader(CommandBehavior.CloseConnection)
             Catch ex As Exception
 
                 If SqlCon.State = ConnectionState.Open Then

@@ -9,6 +9,7 @@ Class sql
     End Sub
     Public Sub New(ByVal connectionstring As String, Optional ByVal default_databasename As String = "")
         default_connectionstring = connectionstring
+        If Not String.IsNullOrEmpty(default_databasename) Then Me.default_databasename = default_databasename
     End Sub
     Public Function sqlcmd(ByVal sqlcmda As String, Optional ByVal databasename As String = "") As Boolean
         Dim _base_connectionstring As String = default_connectionstring
@@ -77,58 +78,60 @@ Class sql
 
     Public Function update(ByVal tablename As String, ByVal namevalues As Dictionary(Of String, String), Optional ByVal ifwhere As String = "") As Boolean
 
-        Dim cnn As New SqlConnection(default_connectionstring)
-        Try
-            cnn.Open()
-            Dim ins_sql As String = String.Empty
-            Dim namevalue As String = String.Empty
-            Dim parms As New List(Of SqlParameter)
-            For Each li In namevalues
-                namevalue += li.Key + " = @p" & parms.Count & ","
-                parms.Add(New SqlParameter("@p" & parms.Count, If(li.Value, String.Empty)))
-            Next
-            namevalue = namevalue.Substring(0, namevalue.Length - 1)
-            ins_sql = "update " + tablename + " set " + namevalue + " where " + ifwhere
+        Using cnn As New SqlConnection(default_connectionstring)
+            Try
+                cnn.Open()
+                Dim ins_sql As String = String.Empty
+                Dim namevalue As String = String.Empty
+                Dim parms As New List(Of SqlParameter)
+                For Each li In namevalues
+                    namevalue += li.Key + " = @p" & parms.Count & ","
+                    parms.Add(New SqlParameter("@p" & parms.Count, If(li.Value, String.Empty)))
+                Next
+                namevalue = namevalue.Substring(0, namevalue.Length - 1)
+                ins_sql = "update " + tablename + " set " + namevalue + " where " + ifwhere
 
-            Dim command As New SqlCommand(ins_sql, cnn)
-            command.Parameters.AddRange(parms.ToArray())
-            Dim i = command.ExecuteNonQuery()
+                Dim command As New SqlCommand(ins_sql, cnn)
+                command.Parameters.AddRange(parms.ToArray())
+                Dim i = command.ExecuteNonQuery()
 
-            If i > 0 Then
-                Return True
-            Else
-                Return False
-            End If
+                If i > 0 Then
+                    Return True
+                Else
+                    Return False
+                End If
 
 
-        Catch ex As Exception
-            If cnn.State = ConnectionState.Open Then
-                cnn.Close()
-            End If
-            MsgBox(ex.Message)
-        End Try
+            Catch ex As Exception
+                If cnn.State = ConnectionState.Open Then
+                    cnn.Close()
+                End If
+                MsgBox(ex.Message)
+            End Try
+        End Using
 
     End Function
 
     Public Function sqlcmd_Scalar(ByVal sqlcomd As String, Optional ByVal devale As String = "") As String
 
-        Dim cn As New SqlConnection(default_connectionstring)
-        Dim _command As New SqlCommand(sqlcomd, cn)
-        Try
-            cn.Open()
+        Using cn As New SqlConnection(default_connectionstring)
+            Dim _command As New SqlCommand(sqlcomd, cn)
+            Try
+                cn.Open()
 
-            Dim _o = _command.ExecuteScalar()
-            If IsDBNull(_o) Then
-                Return devale
-            Else
-                Return CStr(_o)
-            End If
-        Catch ex As Exception
-            If cn.State = ConnectionState.Open Then
-                cn.Close()
-            End If
-            MsgBox(ex.Message)
-        End Try
+                Dim _o = _command.ExecuteScalar()
+                If IsDBNull(_o) Then
+                    Return devale
+                Else
+                    Return CStr(_o)
+                End If
+            Catch ex As Exception
+                If cn.State = ConnectionState.Open Then
+                    cn.Close()
+                End If
+                MsgBox(ex.Message)
+            End Try
+        End Using
     End Function
     Public Function getred(ByVal sqlcomd As String) As SqlDataReader
 
@@ -137,7 +140,7 @@ Class sql
             Try
                 cn.Open()
 
-                getred = _command.ExecuteReader()
+                getred = _command.ExecuteReader(CommandBehavior.CloseConnection)
 
             Catch ex As Exception
                 If cn.State = ConnectionState.Open Then
