@@ -89,7 +89,7 @@ Class sql
                     parms.Add(New SqlParameter("@p" & parms.Count, If(li.Value, String.Empty)))
                 Next
                 namevalue = namevalue.Substring(0, namevalue.Length - 1)
-                ins_sql = "update " + tablename + " set " + namevalue + " where " + ifwhere
+                ins_sql = "update " + tablename + " set " + namevalue + If(String.IsNullOrEmpty(ifwhere), "", " where " + ifwhere)
 
                 Dim command As New SqlCommand(ins_sql, cnn)
                 command.Parameters.AddRange(parms.ToArray())
@@ -254,8 +254,8 @@ Class sql
     ''' </summary>
     Public Function Database_分离(databasename As String) As Boolean
         If (Not Me.isDatabaseExists(databasename)) Then Return True
-        Dim sqllanguage As String = "exec sp_detach_db '" + Replace(databasename, "'", "''") + "',true"
-        sqllanguage += Chr(13) + Chr(10) + "exec sp_dboption '" + Replace(databasename, "'", "''") + "','single user',true"
+        Dim sqllanguage As String = "exec sp_dboption '" + Replace(databasename, "'", "''") + "','single user',true"
+        sqllanguage += Chr(13) + Chr(10) + "exec sp_detach_db '" + Replace(databasename, "'", "''") + "',true"
         Me.sqlcmd(sqllanguage, "master")
         If (Not Me.isDatabaseExists(databasename)) Then Return True
         Return False
