@@ -84,7 +84,14 @@ Public Class SqlTests
         IO.File.WriteAllText(IO.Path.Combine(Application.StartupPath, "config.xml"),
             "<config><data_base><data_base_ip>" & Server & "</data_base_ip><data_base_user>" & User &
             "</data_base_user><data_base_pwd>" & Password & "</data_base_pwd><data_base_instances>shop</data_base_instances></data_base></config>")
-        Assert.Equal("Data Source=" & Server & ";Initial Catalog=shop; User id=" & User & "; Password=" & Password, ExecuteSqlFile.ConString)
+        ' Started from another folder, the program still reads the config.xml beside it.
+        Dim folder = Environment.CurrentDirectory
+        Environment.CurrentDirectory = IO.Path.GetTempPath()
+        Try
+            Assert.Equal("Data Source=" & Server & ";Initial Catalog=shop; User id=" & User & "; Password=" & Password, ExecuteSqlFile.ConString)
+        Finally
+            Environment.CurrentDirectory = folder
+        End Try
         ExecuteSqlFile.MyConnection.Open()
         Assert.Equal("shop", ExecuteSqlFile.MyConnection.Database)
         ExecuteSqlFile.MyConnection.Close()

@@ -28,7 +28,7 @@ Public Class ExecuteSqlFile
                     End If
                     '读取数据库连接
                     Dim _xml As XmlDocument = New XmlDocument
-                    _xml.Load(".\config.xml")
+                    _xml.Load(Application.StartupPath + "\config.xml")
 
                     ' A missing node makes SelectSingleNode return Nothing, so InnerText throws
                     ' and the exception reaches the caller.
