@@ -41,6 +41,13 @@ Public Class PagingTests
     End Sub
 
     <Fact>
+    Public Sub AFailingQueryShowsItsErrorsAndGivesNoPage()
+        Dim page As New DataTable
+        Assert.Equal(2, MessageBoxesDuring(Sub() page = New data_page_source(ConnectionString(), "select n from no_such_table", 10).GetData()))
+        Assert.Null(page)
+    End Sub
+
+    <Fact>
     Public Sub ThePagingToolbarTurnsTheGridsPages()
         Using form As New Form()
             Dim flow As New FlowLayoutPanel With {.Dock = DockStyle.Top, .Height = 40}
@@ -60,6 +67,10 @@ Public Class PagingTests
             Assert.Equal(11, first())
             press("上一页")
             Assert.Equal(1, first())
+            grid.ClearSelection()
+            press("下一页")
+            Assert.Equal(11, first())
+            press("上一页")
             box.Text = "a9b"
             Assert.Equal("9", box.Text)
             press("跳转")

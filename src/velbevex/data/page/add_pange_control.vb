@@ -116,13 +116,13 @@ Public Class add_pange_control
     End Sub
 
     ''' <summary>
-    ''' Only an exact DataGridView is handled. It must have a selected row, since
-    ''' SelectedRows.Item(0) is read.
+    ''' Only an exact DataGridView is handled. With no selected row the last positions are kept.
     ''' </summary>
     Public Sub record_selecte_index()
 
         If Me._ShowControl.GetType = GetType(DataGridView) Then
             Dim DataGridView As DataGridView = Me._ShowControl
+            If DataGridView.SelectedRows.Count = 0 Then Exit Sub
             Me._row_selected_index = DataGridView.SelectedRows.Item(0).Index
             Me._filst_row_index = DataGridView.FirstDisplayedScrollingRowIndex
         End If

@@ -120,7 +120,7 @@ Public Class data_page_source
         sqlstr = "select top " & New String(page_size.ToArray) & " * from (select top " & coust.ToString & " row_number() over(order by(select 0)) as temprowid,* from (" & SqlSelectString & " )as a ) as b where temprowid>" & (coust - _page_size).ToString
 
         Dim res As DataTable = _sqlcmd.Get_Table_Apd(sqlstr)
-        If res.Columns.Count > 0 Then
+        If res IsNot Nothing AndAlso res.Columns.Count > 0 Then
             res.Columns.Remove("temprowid")
         End If
 
