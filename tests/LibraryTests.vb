@@ -34,6 +34,21 @@ Public Class LibraryTests
         End Using
     End Sub
 
+    <Theory, InlineData(False), InlineData(True)>
+    Public Sub SlidingPanelsShowAPanelAtOnceWithNoDirection(copyInDialogs As Boolean)
+        Using form As New Form(), outer As New Panel With {.Size = New Size(200, 100)}, first As New Panel, second As New Panel
+            outer.Controls.AddRange({first, second})
+            form.Controls.Add(outer)
+            form.Show()
+            Dim slider = If(copyInDialogs, CObj(New lh_SqlServerSelect.lh.form.panel.panel_scroll(outer)), New velbevex.form.panel.panel_scroll(outer))
+            slider.setshow(0, 0)
+            Assert.Equal(0, first.Left)
+            slider.setshow(1, 1)
+            Assert.Equal(0, second.Left)
+            Assert.True(first.Left < 0)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub DesDecodesWhatItEncodesWithShortEightCharacterAndLongKeys()
         For Each key In {"ab", "12345678", "a key longer than eight characters"}

@@ -49,8 +49,8 @@ Public Class panel_scroll
 
             Me._panel(index).BringToFront()
 
-            ' fx 1 slides in from the right and fx 2 from the left. Any other value only brings
-            ' the panel to front and leaves _index unchanged.
+            ' fx 1 slides in from the right and fx 2 from the left; fx 0 shows the panel at once.
+            ' Any other value only brings the panel to front and leaves _index unchanged.
             Select Case fx
                 Case 1
                     Dim p_new As Point
@@ -95,6 +95,9 @@ Public Class panel_scroll
                     If Not Me._panel(index).Location.X = 0 Then
                         Me._panel(index).Location = New System.Drawing.Point(0, 0)
                     End If
+                    Me._index = index
+                Case 0
+                    Me._panel(index).Location = New System.Drawing.Point(0, 0)
                     Me._index = index
             End Select
 

@@ -88,6 +88,9 @@ Class panel_scroll
                 End If
                 ''PANEL索引指定值
                 _index = index
+            Case 0
+                _panel(index).Location = New System.Drawing.Point(0, 0)
+                _index = index
         End Select
     End Sub
 
