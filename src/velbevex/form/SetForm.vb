@@ -80,12 +80,13 @@ Public Class FormRound
         '设置右上弧线
         _GraphicsPath.AddArc(_width - _arcLong, _y, _arcLong, _arcLong, 270, 90)
         '设置右下弧线
-        _GraphicsPath.AddArc(_width - _arcLong \ 2, _height - _arcLong \ 2, _arcLong \ 2, _arcLong \ 2, 0, 90)
+        _GraphicsPath.AddArc(_width - _arcLong, _height - _arcLong, _arcLong, _arcLong, 0, 90)
         '设置左下弧线
         _GraphicsPath.AddArc(_x, _height - _arcLong, _arcLong, _arcLong, 90, 90)
         '结合
         _GraphicsPath.CloseAllFigures()
         _from.Region = New Region(_GraphicsPath)
+        _g.Dispose()
     End Sub
 
 End Class

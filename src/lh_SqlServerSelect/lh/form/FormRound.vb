@@ -10,10 +10,11 @@ Public Class FormRound
         Dim g = _from.CreateGraphics()
         fpath.AddArc(x1, y1, r, r, 180, 90)
         fpath.AddArc(x2 - r, y1, r, r, 270, 90)
-        fpath.AddArc(x2 - r \ 2, y2 - r \ 2, r \ 2, r \ 2, 0, 90)
+        fpath.AddArc(x2 - r, y2 - r, r, r, 0, 90)
         fpath.AddArc(x1, y2 - r, r, r, 90, 90)
         fpath.CloseAllFigures()
         _from.Region = New Region(fpath)
+        g.Dispose()
     End Sub
 End Class
 End Namespace
