@@ -80,17 +80,22 @@ Public Class DialogTests
                                                End Sub))
             Assert.Equal(2, form.DataGridView1.ColumnCount)
             form.handes_type_2(New SelectServer.teminfo With {.type = 1})
-            Dim list = ServerList()
-            list.Rows.RemoveAt(1)
-            form.handes_type_2(New SelectServer.teminfo With {.type = 2, .table = list})
+            ' SRV2 resolves to no address: it keeps its row, with an empty address.
+            form.handes_type_2(New SelectServer.teminfo With {.type = 2, .table = ServerList()})
             Dim address = Dns.GetHostAddresses("localhost").First().ToString()
             Assert.Equal(address, form.DataGridView1.Rows(0).Cells(1).Value)
+            Assert.Null(form.DataGridView1.Rows(1).Cells(1).Value)
             form.DataGridView1.Rows(0).Selected = True
             form.Button3.PerformClick()
             Assert.Equal("localhost", form.GetServerNanme)
             Assert.Equal(address, form.GetServerAdress)
             form.GetServerNanme = ""
             Raise(form.DataGridView1, "OnCellContentDoubleClick", New DataGridViewCellEventArgs(0, 0))
+            Assert.Equal("localhost", form.GetServerNanme)
+            form.DataGridView1.ClearSelection()
+            form.DataGridView1.Rows(1).Selected = True
+            form.Button3.PerformClick()
+            Assert.Equal("SRV2", form.TextBox_ServerNanme.Text)
             Assert.Equal("localhost", form.GetServerNanme)
         End Using
     End Sub

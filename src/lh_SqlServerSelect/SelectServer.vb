@@ -104,8 +104,12 @@ Public Class SelectServer
                     Dim rows(1) As String
                     rows(0) = type_.table.Rows(i).Item(0).ToString
                     ' The address column holds the first address DNS returns for the name in
-                    ' column 0. The lookup runs on the UI thread, once per row.
-                    rows(1) = Dns.GetHostAddresses(type_.table.Rows(i).Item(0).ToString).First.ToString
+                    ' column 0, or stays empty when the name resolves to none. The lookup runs on
+                    ' the UI thread, once per row.
+                    Try
+                        rows(1) = Dns.GetHostAddresses(type_.table.Rows(i).Item(0).ToString).First.ToString
+                    Catch ex As Exception
+                    End Try
                     Me.DataGridView1.Rows.Add(rows)
                 Next
 
