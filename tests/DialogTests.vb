@@ -1,4 +1,5 @@
 Imports System.Net
+Imports System.Threading
 Imports lh_SqlServerSelect
 
 Public Class DialogTests
@@ -144,6 +145,30 @@ Public Class DialogTests
             Raise(dialog.DataGridView1, "OnCellMouseDoubleClick", New DataGridViewCellMouseEventArgs(0, 1, 0, 0, New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0)))
             Assert.Equal("SRV2", dialog.TextBox_服务器地址.Text)
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub ClosingTheDialogWhileTheConnectionIsCheckedEndsTheCheckQuietly()
+        Dim failure As Exception = Nothing
+        Using dialog As New SelectSqlserverDialog(False)
+            dialog.Show()
+            dialog.TextBox_服务器地址.Text = Server
+            dialog.TextBox_服务器账号.Text = User
+            dialog.TextBox_服务器密码.Text = "wrong"
+            ' The user closes the dialog as soon as the check has started.
+            AddHandler dialog.Button4.EnabledChanged, Sub() If Not dialog.Button4.Enabled Then dialog.Close()
+            Dim check As New Thread(Sub()
+                                        Try
+                                            dialog.chulishi()
+                                        Catch ex As Exception
+                                            failure = ex
+                                        End Try
+                                    End Sub)
+            check.Start()
+            Assert.True(WaitFor(Function() Not check.IsAlive))
+            Assert.True(dialog.IsDisposed)
+        End Using
+        Assert.Null(failure)
     End Sub
 
     <Theory, InlineData(0), InlineData(1), InlineData(2), InlineData(3)>

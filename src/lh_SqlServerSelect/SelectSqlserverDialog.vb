@@ -64,6 +64,9 @@ Public Class SelectSqlserverDialog
         Catch ex_ As Threading.ThreadAbortException
 
             Exit Sub
+        Catch ex_ As InvalidOperationException When Not IsHandleCreated
+            ' The dialog was closed during the search: there is nothing left to show.
+            Exit Sub
         Catch ex_ As Exception
 
             tem_info.type = 3
@@ -86,9 +89,9 @@ Public Class SelectSqlserverDialog
                 DataGridView1.Columns(3).HeaderText = "版本"
             Case 3
                 DataGridView1.Columns.Add("Sql名称", "Sql名称")
+                DataGridView1.Columns.Add("实例名称 ", "实例名称 ")
+                DataGridView1.Columns.Add("是否群集 ", "是否群集 ")
                 DataGridView1.Columns.Add("版本", "版本")
-                DataGridView1.Columns.Add("Sql名称", "Sql名称")
-                DataGridView1.Columns.Add("是否群集 ", "实例名称 ")
             Case 4
                 PictureBox1.Visible = False
                 Label_xinxi.Visible = False
@@ -213,26 +216,30 @@ Public Class SelectSqlserverDialog
         Dim dgvDelegate As New handles_type(AddressOf handes_type_2)
         Dim tem_info As New teminfo
         tem_info.type = 1
-        Invoke(dgvDelegate, tem_info)
+        Try
+            Invoke(dgvDelegate, tem_info)
 
-        GetSelectedSqlconnectionstring = "Data Source=" & _
-          TextBox_服务器地址.Text & _
-          ";Initial Catalog=master;User ID=" & _
-          TextBox_服务器账号.Text & _
-          ";Password=" & _
-          TextBox_服务器密码.Text & _
-          ";Pooling=true;Connection Timeout=5000"
-        Dim _sql As New lh.data.sql
-        _sql.default_connectionstring = GetSelectedSqlconnectionstring
-        If _sql.isDatabaseConnection(GetSelectedSqlconnectionstring) Then
-            tem_info.type = 2
+            GetSelectedSqlconnectionstring = "Data Source=" & _
+              TextBox_服务器地址.Text & _
+              ";Initial Catalog=master;User ID=" & _
+              TextBox_服务器账号.Text & _
+              ";Password=" & _
+              TextBox_服务器密码.Text & _
+              ";Pooling=true;Connection Timeout=5"
+            Dim _sql As New lh.data.sql
+            _sql.default_connectionstring = GetSelectedSqlconnectionstring
+            If _sql.isDatabaseConnection(GetSelectedSqlconnectionstring) Then
+                tem_info.type = 2
+                Invoke(dgvDelegate, tem_info)
+            Else
+                tem_info.type = 3
+                Invoke(dgvDelegate, tem_info)
+            End If
+            tem_info.type = 4
             Invoke(dgvDelegate, tem_info)
-        Else
-            tem_info.type = 3
-            Invoke(dgvDelegate, tem_info)
-        End If
-        tem_info.type = 4
-        Invoke(dgvDelegate, tem_info)
+        Catch ex_ As InvalidOperationException When Not IsHandleCreated
+            ' The dialog was closed during the check: there is nothing left to show.
+        End Try
     End Sub
 
     Public Sub handes_type_2(ByVal type_ As teminfo)
