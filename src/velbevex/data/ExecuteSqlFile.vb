@@ -37,7 +37,7 @@ Public Class ExecuteSqlFile
                     Dim _node_data_base_pwd As String = _xml.SelectSingleNode("/config/data_base/data_base_pwd").InnerText
                     Dim _node_data_base_instances As String = _xml.SelectSingleNode("/config/data_base/data_base_instances").InnerText
 
-                    default_connectionstring = Convert.ToString(Convert.ToString(Convert.ToString(Convert.ToString("Data Source=") + _node_data_base_ip + ";Initial Catalog=") + _node_data_base_instances + "; User id=") + _node_data_base_user) + "; Password=" + _node_data_base_pwd
+                    default_connectionstring = "Data Source=" + _node_data_base_ip + ";Initial Catalog=" + _node_data_base_instances + "; User id=" + _node_data_base_user + "; Password=" + _node_data_base_pwd
                 Catch ex As Exception
                     Throw ex
                 End Try
