@@ -113,11 +113,11 @@ Public Class data_page_source
         Dim sqlstr As String = String.Empty
         Dim coust As Integer = _page_index * _page_size
 
-        sqlstr = "select top " & New String(page_size.ToArray) & " * from (select top " & page_size.ToString & " * from (select top " & coust.ToString & " * from (" & SqlSelectString & " )as a ) as b ) as c"
+        sqlstr = "select top " & page_size & " * from (select top " & page_size & " * from (select top " & coust.ToString & " * from (" & SqlSelectString & " )as a ) as b ) as c"
 
         ' Rows are numbered without a defined order; keeps rows above coust - page_size, so page 3
         ' of size 10 gives rows 21 to 30.
-        sqlstr = "select top " & New String(page_size.ToArray) & " * from (select top " & coust.ToString & " row_number() over(order by(select 0)) as temprowid,* from (" & SqlSelectString & " )as a ) as b where temprowid>" & (coust - _page_size).ToString
+        sqlstr = "select top " & page_size & " * from (select top " & coust.ToString & " row_number() over(order by(select 0)) as temprowid,* from (" & SqlSelectString & " )as a ) as b where temprowid>" & (coust - _page_size).ToString
 
         Dim res As DataTable = _sqlcmd.Get_Table_Apd(sqlstr)
         If res IsNot Nothing AndAlso res.Columns.Count > 0 Then
