@@ -255,7 +255,7 @@ Class sql
     Public Function Database_分离(databasename As String) As Boolean
         If (Not Me.isDatabaseExists(databasename)) Then Return True
         Dim sqllanguage As String = "exec sp_dboption '" + Replace(databasename, "'", "''") + "','single user',true"
-        sqllanguage += Chr(13) + Chr(10) + "exec sp_detach_db '" + Replace(databasename, "'", "''") + "',true"
+        sqllanguage += vbCrLf + "exec sp_detach_db '" + Replace(databasename, "'", "''") + "',true"
         Me.sqlcmd(sqllanguage, "master")
         If (Not Me.isDatabaseExists(databasename)) Then Return True
         Return False
@@ -266,7 +266,7 @@ Class sql
     Public Function Database_附加(databasename As String, MDF_fielname As String) As Boolean
 
         Dim sqllang As String = String.Empty
-        sqllang += "exec sp_attach_db @dbname = N'" + Replace(databasename, "'", "''") + "'," + Chr(13) + Chr(10) + _
+        sqllang += "exec sp_attach_db @dbname = N'" + Replace(databasename, "'", "''") + "'," + vbCrLf + _
             "@filename1 = N'" + Replace(MDF_fielname, "'", "''") + "'"
 
         Me.sqlcmd(sqllang, "master")
