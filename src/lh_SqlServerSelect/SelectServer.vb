@@ -64,8 +64,8 @@ Public Class SelectServer
             objinfo.type = 1
             Me.Invoke(handler, New Object() {objinfo})
 
-            Dim asds As SqlDataSourceEnumerator = SqlDataSourceEnumerator.Instance
-            Dim table As DataTable = asds.GetDataSources()
+            Dim instance As SqlDataSourceEnumerator = SqlDataSourceEnumerator.Instance
+            Dim table As DataTable = instance.GetDataSources()
             If IsNothing(table) = False Then
                 objinfo.type = 2
                 objinfo.table = table
