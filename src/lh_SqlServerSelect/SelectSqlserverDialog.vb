@@ -141,15 +141,7 @@ Public Class SelectSqlserverDialog
     Public GetSelectedUserName As String = String.Empty
     Public GetSelectedUserPasswrod As String = String.Empty
 
-    Private __is_是否选择数据库 As Boolean
-    Public Property _is_是否选择数据库() As Boolean
-        Get
-            Return __is_是否选择数据库
-        End Get
-        Set(ByVal value As Boolean)
-            __is_是否选择数据库 = value
-        End Set
-    End Property
+    Public Property _is_是否选择数据库 As Boolean
     Private Sub DataGridView1_CellMouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles DataGridView1.CellMouseDoubleClick
         If IsNothing(DataGridView1) OrElse DataGridView1.Rows.Count <= 0 Then Exit Sub
         If DataGridView1.SelectedRows.Count <= 0 OrElse DataGridView1.ColumnCount < 4 Then Exit Sub
