@@ -18,7 +18,6 @@ Public Class DES
 
         '声明一个对称算法，因为DES、3DES、RC2、Rijndael都是属于对称算法类的，它是SymmerticAlgorithm这个抽象类的派生类，声明一个SymmerticAlgorithm类相当于他们都声明了。例如：
         Dim des As DESCryptoServiceProvider = New DESCryptoServiceProvider()
-        Dim i As Integer = des.KeySize
         Dim ms As MemoryStream = New MemoryStream()
 
         '声明CryptoStream(加密流)对象
