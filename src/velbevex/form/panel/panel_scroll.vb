@@ -54,8 +54,6 @@ Public Class panel_scroll
             Select Case fx
                 Case 1
                     Dim p_new As Point
-                    Dim p_id_new As Point
-                    If Not Me._index = -1 Then p_id_new = Me._panel(Me._index).Location
 
                     Me._panel(index).Location = New System.Drawing.Point(Me._paren_panel.Size.Width, 0)
                     p_new = Me._panel(index).Location
@@ -79,8 +77,6 @@ Public Class panel_scroll
                     Me._index = index
                 Case 2
                     Dim p_new As Point
-                    Dim p_id_new As Point
-                    If Not Me._index = -1 Then p_id_new = Me._panel(Me._index).Location
 
                     Me._panel(index).Location = New System.Drawing.Point(Me._paren_panel.Size.Width * -1, 0)
                     p_new = Me._panel(index).Location

@@ -51,7 +51,6 @@ Class panel_scroll
         ''图块移动效果
         Select Case fx
             Case 1
-                Dim point_hide As System.Drawing.Point = If(_index = -1, Nothing, _panel(_index).Location) ''隐藏点
                 Dim point_show As System.Drawing.Point '显示点
                 _panel(index).Location = New System.Drawing.Point(_paren_panel.Size.Width(), 0)  '重定位到初始位置
                 point_show = _panel(index).Location  '重定位到初始位置
@@ -71,7 +70,6 @@ Class panel_scroll
                 ''PANEL索引指定值
                 _index = index
             Case 2
-                Dim point_hide As System.Drawing.Point = If(_index = -1, Nothing, _panel(_index).Location) ''隐藏点
                 Dim point_show As System.Drawing.Point '显示点
                 _panel(index).Location = New System.Drawing.Point(_paren_panel.Size.Width() * -1, 0)  '重定位到初始位置
                 point_show = _panel(index).Location  '重定位到初始位置
