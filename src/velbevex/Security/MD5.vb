@@ -1,5 +1,5 @@
 Imports System.Security.Cryptography
-Namespace velbevex.security
+Namespace velbevex.Security
 Public Class MD5
 
 End Class
